@@ -113,9 +113,16 @@ Public Class FormMain
                 Return False
             End Try
         Else
-            ' File Create
-            svFileStream = New System.IO.FileStream(svFilePath, _
-                                                    System.IO.FileMode.CreateNew, System.IO.FileAccess.Write)
+            Try
+                ' File Create
+                svFileStream = New System.IO.FileStream(svFilePath, _
+                                                        System.IO.FileMode.CreateNew, System.IO.FileAccess.Write)
+            Catch
+                Dim msg As String
+                msg = "Cannot save to this file.    "
+                MessageBox.Show(msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return False
+            End Try
         End If
 
         ' Create BinaryWriter object
@@ -127,7 +134,13 @@ Public Class FormMain
             If Not srcBytes Is Nothing Then
                 bw.Write(srcBytes)
             End If
+            ' Closing writes out what the stream still buffers, so a failure there is caught too.
+            svFileStream.Close()
         Catch
+            Dim msg As String
+            msg = "Cannot save to this file.    "
+            MessageBox.Show(msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
         Finally
             ' Termination processing
             svFileStream.Close()

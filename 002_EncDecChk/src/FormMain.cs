@@ -510,9 +510,8 @@ namespace EncDecChk
 
 			if(fileName == "") return false;
 
-			// An existing file is truncated with FileMode.Create, and opening it is guarded. A new
-			// file uses CreateNew without the guard, so a failure on that path propagates to the
-			// click handler.
+			// An existing file is truncated with FileMode.Create, and a new file is made with
+			// CreateNew. A failure to open either is reported and nothing is written.
 			if(System.IO.File.Exists(fileName) == true)
 			{
 				try
@@ -528,21 +527,35 @@ namespace EncDecChk
 			}
 			else
 			{
-				fs = new FileStream(fileName, FileMode.CreateNew, FileAccess.Write);
+				try
+				{
+					fs = new FileStream(fileName, FileMode.CreateNew, FileAccess.Write);
+				}
+				catch
+				{
+					string msg = "Cannot save to this file.    ";
+					MessageBox.Show(msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Information);
+					return false;
+				}
 			}
 			bw = new BinaryWriter(fs);
 
-			// Write errors are swallowed, and the method still returns true after closing the
-			// stream.
+			// A write error, also one when closing writes out the buffer, is reported and false
+			// is returned.
 			try
 			{
 				if(srcBytes != null)
 				{
 					bw.Write(srcBytes);
 				}
+				fs.Close();
 			}
 			catch
-			{}
+			{
+				string msg = "Cannot save to this file.    ";
+				MessageBox.Show(msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Information);
+				return false;
+			}
 			finally
 			{
 				fs.Close();

@@ -473,15 +473,18 @@ namespace EncDecChk {
 			}
 			
 			br = new BinaryReader( fs );
-			// The whole file is held in memory; the cast to int below limits the usable size to
-			// int.MaxValue bytes.
-			bs = new byte[fs.Length];
-			
-			// A single Read call is trusted to fill the buffer; for FileStream it normally returns
-			// the whole length, but the count is not checked.
-			br.Read( bs, 0, (int)fs.Length );
-			fs.Close();
-			br.Close();
+			try {
+				// The whole file is held in memory; the cast to int below limits the usable size to
+				// int.MaxValue bytes.
+				bs = new byte[fs.Length];
+				
+				// A single Read call is trusted to fill the buffer; for FileStream it normally returns
+				// the whole length, but the count is not checked.
+				br.Read( bs, 0, (int)fs.Length );
+			} finally {
+				fs.Close();
+				br.Close();
+			}
 			
 			fs = null;
 			br = null;
@@ -522,18 +525,28 @@ namespace EncDecChk {
 					return( false );
 				}
 			} else {
-				fs = new FileStream( filePath, FileMode.CreateNew, FileAccess.Write );
+				try {
+					fs = new FileStream( filePath, FileMode.CreateNew, FileAccess.Write );
+				} catch {
+					string msg = "Cannot save to this file." + "    ";
+					MessageBox.Show( msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
+					return( false );
+				}
 			}
 			bw = new BinaryWriter( fs );
 			
-			// Write errors are swallowed, so true is returned even when the data was only partly
-			// written.
+			// A write error, also one when closing writes out the buffer, is reported and false
+			// is returned.
 			try {
 				// ファイルに書き込む
 				if( srcBytes != null ) {
 					bw.Write( srcBytes );
 				}
+				fs.Close();
 			} catch {
+				string msg = "Cannot save to this file." + "    ";
+				MessageBox.Show( msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
+				return( false );
 			} finally {
 				fs.Close();
 				bw.Close();
@@ -611,6 +624,7 @@ namespace EncDecChk {
 		void menuHelpAbout_Click( object sender, EventArgs e ) {
 			FormDlgAbout d = new FormDlgAbout();
 			d.ShowDialog( this );
+			d.Dispose();
 		}
 		
 		// -----------------------------------------------------------------

@@ -77,15 +77,27 @@ Public Class FormMain
                 Return False
             End Try
         Else
-            fs = New System.IO.FileStream(fullPath, IO.FileMode.CreateNew, IO.FileAccess.Write)
+            Try
+                fs = New System.IO.FileStream(fullPath, IO.FileMode.CreateNew, IO.FileAccess.Write)
+            Catch
+                Dim msg As String = "Cannot save to this file.    "
+                MessageBox.Show(msg, "Confirmation", _
+                    System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                Return False
+            End Try
         End If
         Dim bw As New System.IO.BinaryWriter(fs)
         Try
             If Not srcBytes Is Nothing Then
                 bw.Write(srcBytes)
             End If
+            ' Closing writes out what the stream still buffers, so a failure there is caught too.
+            fs.Close()
         Catch
-            ' === Do nothing ===
+            Dim msg As String = "Cannot save to this file.    "
+            MessageBox.Show(msg, "Confirmation", _
+                System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+            Return False
         Finally
             fs.Close()
             bw.Close()

@@ -92,6 +92,19 @@ namespace CsTests
 		}
 
 		[Theory, MemberData(nameof(Parts))]
+		public void SaveToANameTheFileSystemRefuses_SaysCannotSave(string part)
+		{
+			form = Ui.Open(part);
+			Select(0, 0, 2, 0, 1, 0);
+			Pane(1).Text = "abc";
+
+			var said = Ui.Answer(() => Click("buttonEncode"), Ui.Press("Save", Path.Combine(temp, new string('x', 300))), Ui.Press("OK"));
+
+			Assert.Equal("Cannot save to this file.", said.Last());
+			Assert.Equal(2, said.Count);
+		}
+
+		[Theory, MemberData(nameof(Parts))]
 		public void CancelledFileDialogs_ChangeNothing(string part)
 		{
 			form = Ui.Open(part);

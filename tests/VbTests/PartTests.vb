@@ -91,6 +91,18 @@ Public Class PartTests
     End Sub
 
     <Theory, MemberData(NameOf(Parts))>
+    Public Sub SaveToANameTheFileSystemRefuses_SaysCannotSave(ByVal part As String)
+        form = Ui.Open(part)
+        [Select](0, 0, 2, 0, 1, 0)
+        Pane(1).Text = "abc"
+
+        Dim said As List(Of String) = Ui.Answer(Sub() Click("buttonEncode"), Ui.Press("Save", Path.Combine(temp, New String("x"c, 300))), Ui.Press("OK"))
+
+        Assert.Equal("Cannot save to this file.", said.Last())
+        Assert.Equal(2, said.Count)
+    End Sub
+
+    <Theory, MemberData(NameOf(Parts))>
     Public Sub CancelledFileDialogs_ChangeNothing(ByVal part As String)
         form = Ui.Open(part)
         [Select](0, 2, 1, 0, 1, 2)
