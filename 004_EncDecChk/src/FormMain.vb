@@ -217,7 +217,7 @@ Public Class FormMain
         ' * Show "About" dialog box                                                                      *
         ' ************************************************************************************************
         Dim fDlgAbout As New FormDlgAbout
-        Dim flag As DialogResult = fDlgAbout.ShowDialog(Me)
+        fDlgAbout.ShowDialog(Me)
     End Sub
 
 #End Region
@@ -286,7 +286,7 @@ Public Class FormMain
                 ' Base64 and Quoted-Printable output is ASCII, so the saved file has one byte per
                 ' character.
                 Dim byteSaved As Byte() = System.Text.Encoding.Default.GetBytes(strEncDone)
-                Dim flag As Boolean = Me.saveBytesToFile(byteSaved)
+                Me.saveBytesToFile(byteSaved)
         End Select
 
         ' === Display default cursor ===
@@ -363,7 +363,7 @@ Public Class FormMain
             Case 1
                 richTextBox2.Text = System.Text.Encoding.Default.GetString(dstBytes)
             Case 2
-                Dim flag As Boolean = Me.saveBytesToFile(dstBytes)
+                Me.saveBytesToFile(dstBytes)
         End Select
 
         ' === Display default cursor ===
