@@ -630,9 +630,9 @@ namespace EncDecChk {
 		// -----------------------------------------------------------------
 		// エンコード
 		void buttonEncode_Click( object sender, EventArgs e ) {
-			string _sourc = "";
-			string _aim = "";
-			byte[] _bytes = null;
+			string srcText = "";
+			string dstText = "";
+			byte[] srcBytes = null;
 			
 			// カーソルの形を砂時計に変える
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
@@ -642,16 +642,16 @@ namespace EncDecChk {
 			// Each index follows the item order in the combos: 0 Text 1, 1 Text 2, 2 File.
 			// Reordering the items changes what stored settings select.
 			case 0:    // Text 1
-				_sourc = this.richTextBox1.Text;
+				srcText = this.richTextBox1.Text;
 				break;
 			case 1:    // Text 2
-				_sourc = this.richTextBox2.Text;
+				srcText = this.richTextBox2.Text;
 				break;
 			case 2:    // File
-				_bytes = this.getBytesFromFile();
+				srcBytes = this.getBytesFromFile();
 				// Null means the read was cancelled or failed, so the wait cursor is reset before
 				// returning.
-				if( _bytes == null ) {
+				if( srcBytes == null ) {
 					System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
 					return;
 				}
@@ -659,32 +659,31 @@ namespace EncDecChk {
 			}
 			
 			// エンコード
-			if( _bytes == null ) {
+			if( srcBytes == null ) {
 				switch( this.comboEncode1.SelectedIndex ) {
 				case 0:    // Base64
 					// The standard Base64 path converts with Encoding.Default, the system ANSI
 					// code page, so the same text gives different Base64 on machines with other
 					// code pages.
-					byte[] tmpb1 = System.Text.Encoding.Default.GetBytes( _sourc );
-					_aim = System.Convert.ToBase64String( tmpb1 );
+					dstText = System.Convert.ToBase64String( System.Text.Encoding.Default.GetBytes( srcText ) );
 					break;
 				case 1:    // Base64
-					_aim = _b64.EncodeFromString( _sourc, System.Text.Encoding.Default );
+					dstText = _b64.EncodeFromString( srcText, System.Text.Encoding.Default );
 					break;
 				case 2:    // QuotedPrintable
-					_aim = _qp.EncodeFromString( _sourc, System.Text.Encoding.Default );
+					dstText = _qp.EncodeFromString( srcText, System.Text.Encoding.Default );
 					break;
 				}
 			} else {
 				switch( this.comboEncode1.SelectedIndex ) {
 				case 0:    // Base64  (from file)
-					_aim = System.Convert.ToBase64String( _bytes );
+					dstText = System.Convert.ToBase64String( srcBytes );
 					break;
 				case 1:    // Base64  (from file)
-					_aim = _b64.EncodeFromBytes( _bytes );
+					dstText = _b64.EncodeFromBytes( srcBytes );
 					break;
 				case 2:    // RFC2045 (from file)
-					_aim = _qp.EncodeFromBytes( _bytes );
+					dstText = _qp.EncodeFromBytes( srcBytes );
 					break;
 				}
 			}
@@ -692,16 +691,15 @@ namespace EncDecChk {
 			// エンコードの出力先
 			switch( this.comboEncode3.SelectedIndex ) {
 			case 0:    // Text 1
-				this.richTextBox1.Text = _aim;
+				this.richTextBox1.Text = dstText;
 				break;
 			case 1:    // Text 2
-				this.richTextBox2.Text = _aim;
+				this.richTextBox2.Text = dstText;
 				break;
 			case 2:    // File
 				// Encoded output is plain ASCII-range text, so writing it with Encoding.Default
 				// gives the same bytes as the characters shown in the pane.
-				byte[] tmpb2 = System.Text.Encoding.Default.GetBytes( _aim );
-				this.saveBytesToFile( tmpb2 );
+				this.saveBytesToFile( System.Text.Encoding.Default.GetBytes( dstText ) );
 				break;
 			}
 			
@@ -712,9 +710,9 @@ namespace EncDecChk {
 		// -----------------------------------------------------------------
 		// デコード
 		void buttonDecode_Click( object sender, EventArgs e ) {
-			string _sourc = "";
-			byte[] _inbytes = null;
-			byte[] _outbytes = null;
+			string srcText = "";
+			byte[] srcBytes = null;
+			byte[] dstBytes = null;
 			
 			// カーソルの形を砂時計に変える
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
@@ -722,16 +720,16 @@ namespace EncDecChk {
 			// デコードの入力元
 			switch( this.comboDecode2.SelectedIndex ) {
 			case 0:    // Text 1
-				_sourc = this.richTextBox1.Text;
+				srcText = this.richTextBox1.Text;
 				break;
 			case 1:    // Text 2
-				_sourc = this.richTextBox2.Text;
+				srcText = this.richTextBox2.Text;
 				break;
 			case 2:    // File
-				_inbytes = this.getBytesFromFile();
+				srcBytes = this.getBytesFromFile();
 				// Same rule as encoding: a cancelled or failed read stops here after the cursor is
 				// reset.
-				if( _inbytes == null ) {
+				if( srcBytes == null ) {
 					System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
 					return;
 				}
@@ -741,36 +739,36 @@ namespace EncDecChk {
 			// デコード
 			try {
 				bool err = false;
-				// Text input leaves _inbytes null, so its null state picks the string branch; a
+				// Text input leaves srcBytes null, so its null state picks the string branch; a
 				// File source that returned null has already left the method.
-				if( _inbytes == null ) {
+				if( srcBytes == null ) {
 					switch( this.comboDecode1.SelectedIndex ) {
 					case 0:    // Base64
 						// FromBase64String throws on bad characters or bad length; the catch below
 						// turns that into an empty result, so the chosen output is still
 						// overwritten.
-						_outbytes = System.Convert.FromBase64String( _sourc );
+						dstBytes = System.Convert.FromBase64String( srcText );
 						break;
 					case 1:    // Base64
-						_outbytes = _b64.DecodeToBytes( _sourc, out err );
+						dstBytes = _b64.DecodeToBytes( srcText, out err );
 						break;
 					case 2:    // RFC2045
-						_outbytes = _qp.DecodeToBytes( _sourc, out err );
+						dstBytes = _qp.DecodeToBytes( srcText, out err );
 						break;
 					}
 				} else {
 					// File input is turned into text with the system ANSI code page before
 					// decoding, the same code page the encode side uses when it writes a file.
-					string sTmp = System.Text.Encoding.Default.GetString( _inbytes );
+					string srcEncText = System.Text.Encoding.Default.GetString( srcBytes );
 					switch( this.comboDecode1.SelectedIndex ) {
 					case 0:    // Base64  (from file)
-						_outbytes = System.Convert.FromBase64String( sTmp );
+						dstBytes = System.Convert.FromBase64String( srcEncText );
 						break;
 					case 1:    // Base64  (from file)
-						_outbytes = _b64.DecodeToBytes( sTmp, out err );
+						dstBytes = _b64.DecodeToBytes( srcEncText, out err );
 						break;
 					case 2:    // RFC2045 (from file)
-						_outbytes = _qp.DecodeToBytes( sTmp, out err );
+						dstBytes = _qp.DecodeToBytes( srcEncText, out err );
 						break;
 					}
 				}
@@ -783,7 +781,7 @@ namespace EncDecChk {
 			} catch {
 				// An empty array keeps Encoding.GetString and the file writer working after a
 				// failed decode; the output pane is cleared to an empty string.
-				_outbytes = new byte[0];
+				dstBytes = new byte[0];
 				string msg = "Could not decode." + "    ";
 				MessageBox.Show( msg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Asterisk );
 			}
@@ -793,13 +791,13 @@ namespace EncDecChk {
 			case 0:    // Text 1
 				// Decoded bytes are shown as text through the system ANSI code page, so binary
 				// output can come out garbled; choose File to keep the exact bytes.
-				this.richTextBox1.Text = System.Text.Encoding.Default.GetString( _outbytes );
+				this.richTextBox1.Text = System.Text.Encoding.Default.GetString( dstBytes );
 				break;
 			case 1:    // Text 2
-				this.richTextBox2.Text = System.Text.Encoding.Default.GetString( _outbytes );
+				this.richTextBox2.Text = System.Text.Encoding.Default.GetString( dstBytes );
 				break;
 			case 2:    // File
-				this.saveBytesToFile( _outbytes );
+				this.saveBytesToFile( dstBytes );
 				break;
 			}
 			
