@@ -354,7 +354,7 @@ Public Class FormMain
         Try
             ' Only the extended Base64 and quoted-printable decoders get this flag. The standard
             ' decoder reports bad input by throwing, which is handled by the Catch below.
-            Dim erroffset As Boolean = False
+            Dim isFailed As Boolean = False
             If srcBytes Is Nothing Then
                 Select Case comboDecode1.SelectedIndex
                     Case 0
@@ -362,10 +362,10 @@ Public Class FormMain
                         outBytes = System.Convert.FromBase64String(srcText)
                     Case 1
                         ' Base64 extended method
-                        outBytes = _b64.DecodeToBytes(srcText, erroffset)
+                        outBytes = _b64.DecodeToBytes(srcText, isFailed)
                     Case 2
                         ' Quoted printable
-                        outBytes = _qp.DecodeToBytes(srcText, erroffset)
+                        outBytes = _qp.DecodeToBytes(srcText, isFailed)
                 End Select
             Else
                 ' The file's bytes are read back as text in the system code page before decoding,
@@ -375,14 +375,14 @@ Public Class FormMain
                     Case 0
                         outBytes = System.Convert.FromBase64String(srcEncText)
                     Case 1
-                        outBytes = _b64.DecodeToBytes(srcEncText, erroffset)
+                        outBytes = _b64.DecodeToBytes(srcEncText, isFailed)
                     Case 2
-                        outBytes = _qp.DecodeToBytes(srcEncText, erroffset)
+                        outBytes = _qp.DecodeToBytes(srcEncText, isFailed)
                 End Select
             End If
 
             ' This is only a warning. Whatever was decoded is still sent to the chosen output.
-            If erroffset = True Then
+            If isFailed = True Then
                 Dim warnMsg As String
                 warnMsg = "The error was detected. Wrong characters may be included in the decoding source string.    "
                 MessageBox.Show(warnMsg, "Confirmation", MessageBoxButtons.OK, MessageBoxIcon.Information)
