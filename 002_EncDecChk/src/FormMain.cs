@@ -574,10 +574,10 @@ namespace EncDecChk
 
 		private void FormMain_Load(object sender, System.EventArgs e)
 		{
-			AwFormSetting fs = new AwFormSetting();
+			AwFormSetting formSetting = new AwFormSetting();
 			AwIni ini = new AwIni();
 
-			fs.RestoreLocation(this);
+			formSetting.RestoreLocation(this);
 
 			try
 			{
@@ -599,10 +599,10 @@ namespace EncDecChk
 
 		private void FormMain_Closing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			AwFormSetting fs = new AwFormSetting();
+			AwFormSetting formSetting = new AwFormSetting();
 			AwIni ini = new AwIni();
 
-			fs.SaveLocation(this);
+			formSetting.SaveLocation(this);
 
 			// SelectedIndex is -1 when nothing is selected. That value is saved and then rejected
 			// by the combo on the next load.
