@@ -8,7 +8,7 @@ using Xunit;
 namespace CsTests
 {
 	/// <summary>
-	/// The jobs of the C# parts, each run through the part's own FormMain.
+	/// What the C# parts do, each run through the part's own FormMain.
 	/// </summary>
 	public class PartTests : IDisposable
 	{

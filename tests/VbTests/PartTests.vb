@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of the Visual Basic parts, each run through the part's own FormMain.
+''' What the Visual Basic parts do, each run through the part's own FormMain.
 ''' </summary>
 Public Class PartTests
     Implements IDisposable
